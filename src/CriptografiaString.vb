@@ -10,7 +10,7 @@ Public Class CriptografiaString
         If Base64 Then
             dados = System.Convert.FromBase64String(Texto)
         Else
-            dados = System.Text.Encoding.UTF8.GetBytes(Texto)
+            dados = System.Text.Encoding.GetEncoding(28591).GetBytes(Texto)
         End If
         ' Encryption and decryption must name the same key container; an unknown name gets a
         ' freshly generated key, so decrypting then fails.
@@ -34,7 +34,7 @@ Public Class CriptografiaString
         If Base64 Then
             Return System.Convert.ToBase64String(dados)
         Else
-            Return System.Text.Encoding.UTF8.GetString(dados)
+            Return System.Text.Encoding.GetEncoding(28591).GetString(dados)
         End If
     End Function
 

@@ -16,8 +16,9 @@ Public Class CriptografiaString
         ' freshly generated key, so decrypting then fails.
         Dim CspParameters As New CspParameters()
         CspParameters.KeyContainerName = Chave
-        Dim rsa As New RSACryptoServiceProvider(CspParameters)
-        Return System.Text.Encoding.UTF8.GetString(rsa.Decrypt(dados, False))
+        Using rsa As New RSACryptoServiceProvider(CspParameters)
+            Return System.Text.Encoding.UTF8.GetString(rsa.Decrypt(dados, False))
+        End Using
     End Function
 
     Public Shared Function Criptografa(Texto As String, Chave As String) As String
@@ -27,10 +28,11 @@ Public Class CriptografiaString
         Dim dados As Byte()
         Dim CspParameters As New CspParameters()
         CspParameters.KeyContainerName = Chave
-        Dim rsa As New RSACryptoServiceProvider(CspParameters)
-        ' False selects PKCS#1 v1.5 padding, which limits input to the key size in bytes minus
-        ' 11, e.g. 117 UTF-8 bytes for a 1024-bit key.
-        dados = rsa.Encrypt(System.Text.Encoding.UTF8.GetBytes(Texto), False)
+        Using rsa As New RSACryptoServiceProvider(CspParameters)
+            ' False selects PKCS#1 v1.5 padding, which limits input to the key size in bytes minus
+            ' 11, e.g. 117 UTF-8 bytes for a 1024-bit key.
+            dados = rsa.Encrypt(System.Text.Encoding.UTF8.GetBytes(Texto), False)
+        End Using
         If Base64 Then
             Return System.Convert.ToBase64String(dados)
         Else

@@ -12,14 +12,14 @@ Public Class MD5
     Public Function MD5Checksum(Arquivo As String) As String
         Dim md5 As New System.Security.Cryptography.MD5CryptoServiceProvider
         Dim md5hash As Byte()
-        Dim fs As System.IO.FileStream = New System.IO.FileStream(
+        Using fs As System.IO.FileStream = New System.IO.FileStream(
       Arquivo,
     IO.FileMode.Open,
     IO.FileAccess.Read,
     IO.FileShare.Read,
       8192)
-        md5.ComputeHash(fs)
-        fs.Close()
+            md5.ComputeHash(fs)
+        End Using
         md5hash = md5.Hash
 
         Dim t As New System.Text.StringBuilder
@@ -32,10 +32,10 @@ Public Class MD5
 
 #Region "TecTips"
     ''' <summary>
-    ''' Non-ASCII characters become '?' before hashing; output is 32 lowercase hex characters.
+    ''' Hashes the UTF-8 bytes; output is 32 lowercase hex characters.
     ''' </summary>
     Public Function MD5String(Texto As String) As String
-        Dim data As Byte() = Encoding.ASCII.GetBytes(Texto)
+        Dim data As Byte() = Encoding.UTF8.GetBytes(Texto)
         Dim hash As Byte() = New MD5CryptoServiceProvider().ComputeHash(data)
         ' Capacity only: 16 * 2 + 16 / 8 = 34.
         Dim StringLength As Integer = (hash.Length * 2) + (hash.Length / 8)

@@ -23,14 +23,14 @@ Public Class SHA
             Dim sha1 As New System.Security.Cryptography.SHA1CryptoServiceProvider
             ' FileMode.Open fails if the file is missing; FileShare.Read lets other readers
             ' open it but blocks writers during hashing.
-            Dim fs As System.IO.FileStream = New System.IO.FileStream(
+            Using fs As System.IO.FileStream = New System.IO.FileStream(
           Arquivo,
         IO.FileMode.Open,
         IO.FileAccess.Read,
         IO.FileShare.Read,
           8192)
-            sha1.ComputeHash(fs)
-            fs.Close()
+                sha1.ComputeHash(fs)
+            End Using
             ' Hash holds the result of the ComputeHash call above, so it must be read after
             ' that call.
             Dim hash As Byte() = sha1.Hash
@@ -42,14 +42,14 @@ Public Class SHA
             Return t.ToString()
         ElseIf Nivel = Tipo.Criptografia256 Then
             Dim sha256 As New System.Security.Cryptography.SHA256Managed
-            Dim fs As System.IO.FileStream = New System.IO.FileStream(
+            Using fs As System.IO.FileStream = New System.IO.FileStream(
           Arquivo,
         IO.FileMode.Open,
         IO.FileAccess.Read,
         IO.FileShare.Read,
           8192)
-            sha256.ComputeHash(fs)
-            fs.Close()
+                sha256.ComputeHash(fs)
+            End Using
             Dim hash As Byte() = sha256.Hash
             Dim t As New System.Text.StringBuilder
             For Each b As Byte In hash
@@ -58,14 +58,14 @@ Public Class SHA
             Return t.ToString()
         ElseIf Nivel = Tipo.Criptografia384 Then
             Dim sha384 As New System.Security.Cryptography.SHA384Managed
-            Dim fs As System.IO.FileStream = New System.IO.FileStream(
+            Using fs As System.IO.FileStream = New System.IO.FileStream(
           Arquivo,
         IO.FileMode.Open,
         IO.FileAccess.Read,
         IO.FileShare.Read,
           8192)
-            sha384.ComputeHash(fs)
-            fs.Close()
+                sha384.ComputeHash(fs)
+            End Using
             Dim hash As Byte() = sha384.Hash
             Dim t As New System.Text.StringBuilder
             For Each b As Byte In hash
@@ -74,14 +74,14 @@ Public Class SHA
             Return t.ToString()
         ElseIf Nivel = Tipo.Criptografia512 Then
             Dim sha512 As New System.Security.Cryptography.SHA512Managed
-            Dim fs As System.IO.FileStream = New System.IO.FileStream(
+            Using fs As System.IO.FileStream = New System.IO.FileStream(
           Arquivo,
         IO.FileMode.Open,
         IO.FileAccess.Read,
         IO.FileShare.Read,
           8192)
-            sha512.ComputeHash(fs)
-            fs.Close()
+                sha512.ComputeHash(fs)
+            End Using
             Dim hash As Byte() = sha512.Hash
             Dim t As New System.Text.StringBuilder
             For Each b As Byte In hash
@@ -97,12 +97,11 @@ Public Class SHA
 
 #Region "TecTips"
     ''' <summary>
-    ''' Returns lowercase hex of the ASCII bytes; non-ASCII characters become '?', so such texts
-    ''' can share a hash. A Nivel outside Tipo returns Nothing.
+    ''' Returns lowercase hex of the hash of the UTF-8 bytes. A Nivel outside Tipo returns Nothing.
     ''' </summary>
     Public Function SHA1String(Texto As String, Nivel As Tipo) As String
         If Nivel = Tipo.Normal Then
-            Dim data As Byte() = Encoding.ASCII.GetBytes(Texto)
+            Dim data As Byte() = Encoding.UTF8.GetBytes(Texto)
             Dim sha As SHA1Managed = New SHA1Managed()
             Dim hash As Byte() = sha.ComputeHash(data)
 
@@ -116,7 +115,7 @@ Public Class SHA
             Next
             Return strBldr.ToString().TrimEnd(" ").ToLower()
         ElseIf Nivel = Tipo.Criptografia256 Then
-            Dim data As Byte() = Encoding.ASCII.GetBytes(Texto)
+            Dim data As Byte() = Encoding.UTF8.GetBytes(Texto)
             Dim sha As SHA256Managed = New SHA256Managed()
             Dim hash As Byte() = sha.ComputeHash(data)
 
@@ -128,7 +127,7 @@ Public Class SHA
             Next
             Return strBldr.ToString().TrimEnd(" ").ToLower()
         ElseIf Nivel = Tipo.Criptografia384 Then
-            Dim data As Byte() = Encoding.ASCII.GetBytes(Texto)
+            Dim data As Byte() = Encoding.UTF8.GetBytes(Texto)
             Dim sha As SHA384Managed = New SHA384Managed()
             Dim hash As Byte() = sha.ComputeHash(data)
 
@@ -140,7 +139,7 @@ Public Class SHA
             Next
             Return strBldr.ToString().TrimEnd(" ").ToLower()
         ElseIf Nivel = Tipo.Criptografia512 Then
-            Dim data As Byte() = Encoding.ASCII.GetBytes(Texto)
+            Dim data As Byte() = Encoding.UTF8.GetBytes(Texto)
             Dim sha As SHA512Managed = New SHA512Managed()
             Dim hash As Byte() = sha.ComputeHash(data)
 

@@ -1,7 +1,8 @@
 Imports System.IO
 Imports Xunit
 
-' Valores conhecidos: os vetores publicados para "abc" e, nos HMAC, a chave "Jefe" (RFC 2202 e 4231).
+' Valores conhecidos: os vetores publicados para "abc" e, nos HMAC, a chave "Jefe" (RFC 2202 e 4231);
+' "ação" é hasheado em UTF-8.
 Public Class HashTests
     Implements IDisposable
 
@@ -31,6 +32,7 @@ Public Class HashTests
         Assert.Equal(SHA384Abc, sha.GeraString("abc", Hash.SHA.Tipo.Criptografia384))
         Assert.Equal(SHA512Abc, sha.GeraString("abc", Hash.SHA.Tipo.Criptografia512))
         Assert.Equal("qZk+NkcGgWq6PiVxeFDCbJzQ2J0=", sha.GeraString("abc", Hash.SHA.Tipo.Normal, False))
+        Assert.Equal("0664077f33cc3ebbaa4bbdacac0eb70e740983080f01dce29929e73b7785a7ad", sha.GeraString("ação", Hash.SHA.Tipo.Criptografia256))
         Assert.Equal(SHA1Abc.ToUpper, sha.Checksum(Arquivo, Hash.SHA.Tipo.Normal))
         Assert.Equal(SHA256Abc.ToUpper, sha.Checksum(Arquivo, Hash.SHA.Tipo.Criptografia256))
         Assert.Equal(SHA384Abc.ToUpper, sha.Checksum(Arquivo, Hash.SHA.Tipo.Criptografia384))
@@ -41,6 +43,7 @@ Public Class HashTests
     Public Sub SHA()
         Dim sha As New BRALEFEN.SHA()
         Assert.Equal(SHA1Abc, sha.SHA1String("abc", BRALEFEN.SHA.Tipo.Normal))
+        Assert.Equal("644592cf078fc24b8a439a9d59d286518b4aadcb", sha.SHA1String("ação", BRALEFEN.SHA.Tipo.Normal))
         Assert.Equal(SHA256Abc, sha.SHA1String("abc", BRALEFEN.SHA.Tipo.Criptografia256))
         Assert.Equal(SHA384Abc, sha.SHA1String("abc", BRALEFEN.SHA.Tipo.Criptografia384))
         Assert.Equal(SHA512Abc, sha.SHA1String("abc", BRALEFEN.SHA.Tipo.Criptografia512))
@@ -56,6 +59,8 @@ Public Class HashTests
         Assert.Equal("kAFQmDzST7DWlj99KOF/cg==", New Hash.MD5().GeraString("abc", False))
         Assert.Equal(MD5Abc.ToUpper, New Hash.MD5().Checksum(Arquivo))
         Assert.Equal(MD5Abc, New BRALEFEN.MD5().MD5String("abc"))
+        Assert.Equal("ce762a2c8073e0b6ad5d9bc99283af67", New Hash.MD5().GeraString("ação"))
+        Assert.Equal("ce762a2c8073e0b6ad5d9bc99283af67", New BRALEFEN.MD5().MD5String("ação"))
         Assert.Equal(MD5Abc.ToUpper, New BRALEFEN.MD5().MD5Checksum(Arquivo))
         Assert.Equal("zhRzz4DGs/2o49/ABq3DFQ==", BRALEFEN.MD5.GenerateHash("abc"))
     End Sub
@@ -63,6 +68,7 @@ Public Class HashTests
     <Fact>
     Public Sub RIPEMD160()
         Assert.Equal(RIPEMD160Abc, New Hash.RIPEMD160().GeraString("abc"))
+        Assert.Equal("640eb42c214732326f44bd2016c5ecc80f0cc7e1", New Hash.RIPEMD160().GeraString("ação"))
         Assert.Equal(RIPEMD160Abc.ToUpper, New Hash.RIPEMD160().Checksum(Arquivo))
     End Sub
 
@@ -76,6 +82,8 @@ Public Class HashTests
         Assert.Equal("af45d2e376484031617f78d2b58a6b1b9c7ef464f5a01b47e42ec3736322445e8e2240ca5e69e2c78b3239ecfab21649", sha.GeraString(Jefe, Hash.HMACSHA.Tipo.Criptografia384, "Jefe"))
         Assert.Equal("164b7a7bfcf819e2e395fbe73b56e0a387bd64222e831fd610270cd7ea2505549758bf75c05a994a6d034f65f8f0e6fdcaeab1a34d4a6b4b636e070a38bce737", sha.GeraString(Jefe, Hash.HMACSHA.Tipo.Criptografia512, "Jefe"))
         Assert.Equal("DCPcGaDzQfWWWTePRiG7Sw==", New Hash.HMACMD5().GeraString("abc", "Jefe", False))
+        Assert.Equal("23a36645cd1ef069023064b5cbcddabe", New Hash.HMACMD5().GeraString("ação", "chave ç"))
+        Assert.Equal("af7e5449407f17228f834d00bdbce86d70931770", sha.GeraString("ação", Hash.HMACSHA.Tipo.Normal, "chave ç"))
     End Sub
 
     ' Checksum dos HMAC usa uma chave aleatória a cada chamada: só o tamanho e os dígitos são fixos.

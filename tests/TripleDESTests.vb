@@ -45,6 +45,9 @@ Public Class TripleDESTests
         Assert.Equal(cripto.Criptografa("abc", "0123456789abcdef", IV), cripto.Criptografa("abc", "0123456789abcdefXYZ", IV))
         Assert.Equal(cripto.Criptografa("abc", "0123456789abcdef", {1, 2, 3, 1, 2, 3, 1, 2}), cripto.Criptografa("abc", "0123456789abcdef", New Byte() {1, 2, 3}))
         Assert.Equal(cripto.Criptografa("abc", "0123456789abcdef", IV), cripto.Criptografa("abc", "0123456789abcdef", New Byte() {1, 2, 3, 4, 5, 6, 7, 8, 9, 10}))
+        ' Repetida, uma chave de 8 caracteres tem as duas metades iguais: o resultado é o do TripleDES com essa chave
+        Assert.Equal("M6/ZrDcYsCQ=", cripto.Criptografa("abc", "senha123", IV))
+        Assert.Equal("abc", cripto.Descriptografa("M6/ZrDcYsCQ=", "senha123", IV))
     End Sub
 
     <Fact>

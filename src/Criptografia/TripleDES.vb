@@ -157,6 +157,9 @@ Namespace Criptografia
                 ' Pega a Key no formato Byte
                 encByteKey = KeyHandler(encKey, (objCrypto.LegalKeySizes(0).MinSize \ 8))
 
+                ' Com as duas metades da chave iguais (1, 2, 4 ou 8 caracteres repetidos), o TripleDES equivale ao DES com a primeira metade, e o provedor a recusaria como chave fraca
+                If System.Security.Cryptography.TripleDES.IsWeakKey(encByteKey) Then objCrypto = New DESCryptoServiceProvider : ReDim Preserve encByteKey(7)
+
                 objCryptoStream = New CryptoStream(objMemoryStream, objCrypto.CreateEncryptor(encByteKey, arrIV), CryptoStreamMode.Write)
 
                 With New StreamWriter(objCryptoStream)
@@ -226,6 +229,9 @@ Namespace Criptografia
                 ' Pega a Key no formato Byte
                 encByteKey = KeyHandler(encKey, (objCrypto.LegalKeySizes(0).MinSize \ 8))
 
+                ' Com as duas metades da chave iguais (1, 2, 4 ou 8 caracteres repetidos), o TripleDES equivale ao DES com a primeira metade, e o provedor a recusaria como chave fraca
+                If System.Security.Cryptography.TripleDES.IsWeakKey(encByteKey) Then objCrypto = New DESCryptoServiceProvider : ReDim Preserve encByteKey(7)
+
                 objMemoryStream = New MemoryStream(Convert.FromBase64String(value))
                 objCryptoStream = New CryptoStream(objMemoryStream, objCrypto.CreateDecryptor(encByteKey, arrIV), CryptoStreamMode.Read)
                 objStreamReader = New StreamReader(objCryptoStream)
@@ -252,7 +258,7 @@ Namespace Criptografia
         ''' <returns></returns>
         Private Function IVHandler(arrIV As Byte(), intSize As Integer) As Byte()
 
-            Dim arrTempIV(intSize) As Byte
+            Dim arrTempIV(intSize - 1) As Byte
             Dim intIndexIV As Integer
             Dim intIndex As Integer
 

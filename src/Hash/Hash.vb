@@ -15,23 +15,22 @@ Namespace Hash
         Public Function Checksum(Arquivo As String) As String
 
             ' Declara as variáveis
-            Dim fs As FileStream
             Dim nivel As New MD5CryptoServiceProvider
             Dim byteChecksum() As Byte
             Dim nivelByteChecksum As Byte
 
             ' Validação: Garante que o arquivo exista
-            fs = New FileStream(Arquivo, _
+            Using fs As New FileStream(Arquivo, _
                                  FileMode.Open, _
                                  FileAccess.Read, _
                                  FileShare.Read, _
                                  8192)
 
-            ' Cria o checksum para o arquivo
-            nivel.ComputeHash(fs)
+                ' Cria o checksum para o arquivo
+                nivel.ComputeHash(fs)
 
             ' Fecha o arquivo
-            fs.Close()
+            End Using
 
             ' Recebe o valor calculado em um array de bytes
             byteChecksum = nivel.Hash
@@ -56,7 +55,7 @@ Namespace Hash
 
             ' Declara as variáveis
             Dim byteHash() As Byte
-            Dim byteByte() As Byte = System.Text.ASCIIEncoding.ASCII.GetBytes(Texto)
+            Dim byteByte() As Byte = System.Text.Encoding.UTF8.GetBytes(Texto)
             Dim provedor As New MD5CryptoServiceProvider
 
             ' Aplica o hash
@@ -91,23 +90,22 @@ Namespace Hash
         Public Function Checksum(Arquivo As String) As String
 
             ' Declara as variáveis
-            Dim fs As FileStream
             Dim nivel As New RIPEMD160Managed
             Dim byteChecksum() As Byte
             Dim nivelByteChecksum As Byte
 
             ' Validação: Garante que o arquivo exista
-            fs = New FileStream(Arquivo, _
+            Using fs As New FileStream(Arquivo, _
                                  FileMode.Open, _
                                  FileAccess.Read, _
                                  FileShare.Read, _
                                  8192)
 
-            ' Cria o checksum para o arquivo
-            nivel.ComputeHash(fs)
+                ' Cria o checksum para o arquivo
+                nivel.ComputeHash(fs)
 
             ' Fecha o arquivo
-            fs.Close()
+            End Using
 
             ' Recebe o valor calculado em um array de bytes
             byteChecksum = nivel.Hash
@@ -132,7 +130,7 @@ Namespace Hash
 
             ' Declara as variáveis
             Dim byteHash() As Byte
-            Dim byteByte() As Byte = System.Text.ASCIIEncoding.ASCII.GetBytes(Texto)
+            Dim byteByte() As Byte = System.Text.Encoding.UTF8.GetBytes(Texto)
             Dim provedor As New RIPEMD160Managed
 
             ' Aplica o hash
@@ -167,23 +165,22 @@ Namespace Hash
         Public Function Checksum(Arquivo As String) As String
 
             ' Declara as variáveis
-            Dim fs As FileStream
             Dim byteChecksum() As Byte
             Dim nivelByteChecksum As Byte
             Dim nivel As New System.Security.Cryptography.HMACMD5
 
             ' Validação: Garante que o arquivo exista
-            fs = New FileStream(Arquivo, _
+            Using fs As New FileStream(Arquivo, _
                                  FileMode.Open, _
                                  FileAccess.Read, _
                                  FileShare.Read, _
                                  8192)
 
-            ' Cria o checksum para o arquivo
-            nivel.ComputeHash(fs)
+                ' Cria o checksum para o arquivo
+                nivel.ComputeHash(fs)
 
             ' Fecha o arquivo
-            fs.Close()
+            End Using
 
             ' Recebe o valor calculado em um array de bytes
             byteChecksum = nivel.Hash
@@ -209,8 +206,8 @@ Namespace Hash
 
             ' Declara as variáveis
             Dim byteHash() As Byte
-            Dim byteByte() As Byte = System.Text.ASCIIEncoding.ASCII.GetBytes(Texto)
-            Dim hmac As New System.Security.Cryptography.HMACMD5(System.Text.ASCIIEncoding.ASCII.GetBytes(Chave))
+            Dim byteByte() As Byte = System.Text.Encoding.UTF8.GetBytes(Texto)
+            Dim hmac As New System.Security.Cryptography.HMACMD5(System.Text.Encoding.UTF8.GetBytes(Chave))
 
             ' Aplica o hash
             byteHash = hmac.ComputeHash(byteByte)
@@ -244,23 +241,22 @@ Namespace Hash
         Public Function Checksum(Arquivo As String) As String
 
             ' Declara as variáveis
-            Dim fs As FileStream
             Dim byteChecksum() As Byte
             Dim nivelByteChecksum As Byte
             Dim nivel As New System.Security.Cryptography.HMACRIPEMD160
 
             ' Validação: Garante que o arquivo exista
-            fs = New FileStream(Arquivo, _
+            Using fs As New FileStream(Arquivo, _
                                  FileMode.Open, _
                                  FileAccess.Read, _
                                  FileShare.Read, _
                                  8192)
 
-            ' Cria o checksum para o arquivo
-            nivel.ComputeHash(fs)
+                ' Cria o checksum para o arquivo
+                nivel.ComputeHash(fs)
 
             ' Fecha o arquivo
-            fs.Close()
+            End Using
 
             ' Recebe o valor calculado em um array de bytes
             byteChecksum = nivel.Hash
@@ -286,8 +282,8 @@ Namespace Hash
 
             ' Declara as variáveis
             Dim byteHash() As Byte
-            Dim byteByte() As Byte = System.Text.ASCIIEncoding.ASCII.GetBytes(Texto)
-            Dim hmac As New System.Security.Cryptography.HMACRIPEMD160(System.Text.ASCIIEncoding.ASCII.GetBytes(Chave))
+            Dim byteByte() As Byte = System.Text.Encoding.UTF8.GetBytes(Texto)
+            Dim hmac As New System.Security.Cryptography.HMACRIPEMD160(System.Text.Encoding.UTF8.GetBytes(Chave))
 
             ' Aplica o hash
             byteHash = hmac.ComputeHash(byteByte)
@@ -337,7 +333,6 @@ Namespace Hash
             If Nivel = Tipo.Normal Then
 
                 ' Declara as variáveis
-                Dim fs As FileStream
                 Dim byteChecksum() As Byte
                 Dim nivelByteChecksum As Byte
                 Dim sOutput As StringBuilder
@@ -346,13 +341,13 @@ Namespace Hash
                 cp1 = New HMACSHA1
 
                 ' Validação: Garante que o arquivo exista
-                fs = New FileStream(Arquivo, FileMode.Open, FileAccess.Read, FileShare.Read, BUFFER_SIZE)
+                Using fs As New FileStream(Arquivo, FileMode.Open, FileAccess.Read, FileShare.Read, BUFFER_SIZE)
 
-                ' Cria o checksum para o arquivo
-                cp1.ComputeHash(fs)
+                    ' Cria o checksum para o arquivo
+                    cp1.ComputeHash(fs)
 
                 ' Fecha o arquivo
-                fs.Close()
+                End Using
 
                 ' Recebe o valor calculado em um array de bytes
                 byteChecksum = cp1.Hash
@@ -369,7 +364,6 @@ Namespace Hash
             ElseIf Nivel = Tipo.Criptografia256 Then
 
                 ' Declara as variáveis
-                Dim fs As FileStream
                 Dim byteChecksum() As Byte
                 Dim nivelByteChecksum As Byte
                 Dim sOutput As StringBuilder
@@ -378,13 +372,13 @@ Namespace Hash
                 cp2 = New HMACSHA256
 
                 ' Validação: Garante que o arquivo exista
-                fs = New FileStream(Arquivo, FileMode.Open, FileAccess.Read, FileShare.Read, BUFFER_SIZE)
+                Using fs As New FileStream(Arquivo, FileMode.Open, FileAccess.Read, FileShare.Read, BUFFER_SIZE)
 
-                ' Cria o checksum para o arquivo
-                cp2.ComputeHash(fs)
+                    ' Cria o checksum para o arquivo
+                    cp2.ComputeHash(fs)
 
                 ' Fecha o arquivo
-                fs.Close()
+                End Using
 
                 ' Recebe o valor calculado em um array de bytes
                 byteChecksum = cp2.Hash
@@ -401,7 +395,6 @@ Namespace Hash
             ElseIf Nivel = Tipo.Criptografia384 Then
 
                 ' Declara as variáveis
-                Dim fs As FileStream
                 Dim byteChecksum() As Byte
                 Dim nivelByteChecksum As Byte
                 Dim sOutput As StringBuilder
@@ -410,13 +403,13 @@ Namespace Hash
                 cp3 = New HMACSHA384
 
                 ' Validação: Garante que o arquivo exista
-                fs = New FileStream(Arquivo, FileMode.Open, FileAccess.Read, FileShare.Read, BUFFER_SIZE)
+                Using fs As New FileStream(Arquivo, FileMode.Open, FileAccess.Read, FileShare.Read, BUFFER_SIZE)
 
-                ' Cria o checksum para o arquivo
-                cp3.ComputeHash(fs)
+                    ' Cria o checksum para o arquivo
+                    cp3.ComputeHash(fs)
 
                 ' Fecha o arquivo
-                fs.Close()
+                End Using
 
                 ' Recebe o valor calculado em um array de bytes
                 byteChecksum = cp3.Hash
@@ -433,7 +426,6 @@ Namespace Hash
             ElseIf Nivel = Tipo.Criptografia512 Then
 
                 ' Declara as variáveis
-                Dim fs As FileStream
                 Dim byteChecksum() As Byte
                 Dim nivelByteChecksum As Byte
                 Dim sOutput As StringBuilder
@@ -442,13 +434,13 @@ Namespace Hash
                 cp4 = New HMACSHA512
 
                 ' Validação: Garante que o arquivo exista
-                fs = New FileStream(Arquivo, FileMode.Open, FileAccess.Read, FileShare.Read, BUFFER_SIZE)
+                Using fs As New FileStream(Arquivo, FileMode.Open, FileAccess.Read, FileShare.Read, BUFFER_SIZE)
 
-                ' Cria o checksum para o arquivo
-                cp4.ComputeHash(fs)
+                    ' Cria o checksum para o arquivo
+                    cp4.ComputeHash(fs)
 
                 ' Fecha o arquivo
-                fs.Close()
+                End Using
 
                 ' Recebe o valor calculado em um array de bytes
                 byteChecksum = cp4.Hash
@@ -495,8 +487,8 @@ Namespace Hash
             ' Verifica se o hash é o nivel Normal
             If Nivel = Tipo.Normal Then
 
-                byteByte = System.Text.ASCIIEncoding.ASCII.GetBytes(Texto)
-                Dim hmac1 As New HMACSHA1(System.Text.ASCIIEncoding.ASCII.GetBytes(Chave))
+                byteByte = System.Text.Encoding.UTF8.GetBytes(Texto)
+                Dim hmac1 As New HMACSHA1(System.Text.Encoding.UTF8.GetBytes(Chave))
                 byteHash = hmac1.ComputeHash(byteByte)
 
                 ' Eventual exibição hexadecimal
@@ -513,8 +505,8 @@ Namespace Hash
 
             ElseIf Nivel = Tipo.Criptografia256 Then
 
-                byteByte = System.Text.ASCIIEncoding.ASCII.GetBytes(Texto)
-                Dim hmac2 As New HMACSHA256(System.Text.ASCIIEncoding.ASCII.GetBytes(Chave))
+                byteByte = System.Text.Encoding.UTF8.GetBytes(Texto)
+                Dim hmac2 As New HMACSHA256(System.Text.Encoding.UTF8.GetBytes(Chave))
                 byteHash = hmac2.ComputeHash(byteByte)
 
                 ' Eventual exibição hexadecimal
@@ -531,8 +523,8 @@ Namespace Hash
 
             ElseIf Nivel = Tipo.Criptografia384 Then
 
-                byteByte = System.Text.ASCIIEncoding.ASCII.GetBytes(Texto)
-                Dim hmac3 As New HMACSHA384(System.Text.ASCIIEncoding.ASCII.GetBytes(Chave))
+                byteByte = System.Text.Encoding.UTF8.GetBytes(Texto)
+                Dim hmac3 As New HMACSHA384(System.Text.Encoding.UTF8.GetBytes(Chave))
                 byteHash = hmac3.ComputeHash(byteByte)
 
                 ' Eventual exibição hexadecimal
@@ -549,8 +541,8 @@ Namespace Hash
 
             ElseIf Nivel = Tipo.Criptografia512 Then
 
-                byteByte = System.Text.ASCIIEncoding.ASCII.GetBytes(Texto)
-                Dim hmac4 As New HMACSHA512(System.Text.ASCIIEncoding.ASCII.GetBytes(Chave))
+                byteByte = System.Text.Encoding.UTF8.GetBytes(Texto)
+                Dim hmac4 As New HMACSHA512(System.Text.Encoding.UTF8.GetBytes(Chave))
                 byteHash = hmac4.ComputeHash(byteByte)
 
                 ' Eventual exibição hexadecimal

@@ -45,9 +45,9 @@ Namespace Hash
                 Dim md5 As New SHA1CryptoServiceProvider()
                 ' FileShare.Read lets other readers open the file meanwhile. A missing file throws
                 ' FileNotFoundException before any hashing.
-                Dim fs As FileStream = New FileStream(Arquivo, FileMode.Open, FileAccess.Read, FileShare.Read, 8192)
-                md5.ComputeHash(fs)
-                fs.Close()
+                Using fs As FileStream = New FileStream(Arquivo, FileMode.Open, FileAccess.Read, FileShare.Read, 8192)
+                    md5.ComputeHash(fs)
+                End Using
 
                 ' Hash holds the result of the last ComputeHash, so it must be read after that
                 ' call.
@@ -66,9 +66,9 @@ Namespace Hash
             ElseIf Nivel = Tipo.Criptografia256 Then
 
                 Dim md5 As New SHA256Managed()
-                Dim fs As FileStream = New FileStream(Arquivo, FileMode.Open, FileAccess.Read, FileShare.Read, 8192)
-                md5.ComputeHash(fs)
-                fs.Close()
+                Using fs As FileStream = New FileStream(Arquivo, FileMode.Open, FileAccess.Read, FileShare.Read, 8192)
+                    md5.ComputeHash(fs)
+                End Using
 
                 Dim hash As Byte() = md5.Hash
                 Dim s As New StringBuilder()
@@ -83,9 +83,9 @@ Namespace Hash
             ElseIf Nivel = Tipo.Criptografia384 Then
 
                 Dim md5 As New SHA384Managed()
-                Dim fs As FileStream = New FileStream(Arquivo, FileMode.Open, FileAccess.Read, FileShare.Read, 8192)
-                md5.ComputeHash(fs)
-                fs.Close()
+                Using fs As FileStream = New FileStream(Arquivo, FileMode.Open, FileAccess.Read, FileShare.Read, 8192)
+                    md5.ComputeHash(fs)
+                End Using
 
                 Dim hash As Byte() = md5.Hash
                 Dim s As New StringBuilder()
@@ -100,9 +100,9 @@ Namespace Hash
             ElseIf Nivel = Tipo.Criptografia512 Then
 
                 Dim md5 As New SHA512Managed()
-                Dim fs As FileStream = New FileStream(Arquivo, FileMode.Open, FileAccess.Read, FileShare.Read, 8192)
-                md5.ComputeHash(fs)
-                fs.Close()
+                Using fs As FileStream = New FileStream(Arquivo, FileMode.Open, FileAccess.Read, FileShare.Read, 8192)
+                    md5.ComputeHash(fs)
+                End Using
 
                 Dim hash As Byte() = md5.Hash
                 Dim s As New StringBuilder()
@@ -132,10 +132,9 @@ Namespace Hash
             ' Nothing.
             If Nivel = Tipo.Normal Then
 
-                ' Encoding.ASCII turns every character above 127 into '?', so texts that differ
-                ' only in such characters give the same hash. A Nothing text throws
+                ' The text is hashed as UTF-8, so accented characters count. A Nothing text throws
                 ' ArgumentNullException.
-                Dim Plainbytes() As Byte = Encoding.ASCII.GetBytes(Texto)
+                Dim Plainbytes() As Byte = Encoding.UTF8.GetBytes(Texto)
                 Dim sha As SHA1Managed = New SHA1Managed
                 Dim bvetor() As Byte = sha.ComputeHash(Plainbytes)
                 If Hexa = False Then
@@ -162,7 +161,7 @@ Namespace Hash
 
             ElseIf Nivel = Tipo.Criptografia256 Then
 
-                Dim Plainbytes() As Byte = Encoding.ASCII.GetBytes(Texto)
+                Dim Plainbytes() As Byte = Encoding.UTF8.GetBytes(Texto)
                 Dim sha As SHA256Managed = New SHA256Managed
                 Dim bvetor() As Byte = sha.ComputeHash(Plainbytes)
                 If Hexa = False Then
@@ -183,7 +182,7 @@ Namespace Hash
 
             ElseIf Nivel = Tipo.Criptografia384 Then
 
-                Dim Plainbytes() As Byte = Encoding.ASCII.GetBytes(Texto)
+                Dim Plainbytes() As Byte = Encoding.UTF8.GetBytes(Texto)
                 Dim sha As SHA384Managed = New SHA384Managed
                 Dim bvetor() As Byte = sha.ComputeHash(Plainbytes)
                 If Hexa = False Then
@@ -204,7 +203,7 @@ Namespace Hash
 
             ElseIf Nivel = Tipo.Criptografia512 Then
 
-                Dim Plainbytes() As Byte = Encoding.ASCII.GetBytes(Texto)
+                Dim Plainbytes() As Byte = Encoding.UTF8.GetBytes(Texto)
                 Dim sha As SHA512Managed = New SHA512Managed
                 Dim bvetor() As Byte = sha.ComputeHash(Plainbytes)
                 If Hexa = False Then

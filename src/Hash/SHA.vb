@@ -42,16 +42,16 @@ Namespace Hash
             ' Nothing.
             If Nivel = Tipo.Normal Then
 
-                Dim md5 As New SHA1CryptoServiceProvider()
+                Dim sha As New SHA1CryptoServiceProvider()
                 ' FileShare.Read lets other readers open the file meanwhile. A missing file throws
                 ' FileNotFoundException before any hashing.
                 Using fs As FileStream = New FileStream(Arquivo, FileMode.Open, FileAccess.Read, FileShare.Read, 8192)
-                    md5.ComputeHash(fs)
+                    sha.ComputeHash(fs)
                 End Using
 
                 ' Hash holds the result of the last ComputeHash, so it must be read after that
                 ' call.
-                Dim hash As Byte() = md5.Hash
+                Dim hash As Byte() = sha.Hash
                 Dim s As New StringBuilder()
                 Dim b As Byte
 
@@ -65,12 +65,12 @@ Namespace Hash
 
             ElseIf Nivel = Tipo.Criptografia256 Then
 
-                Dim md5 As New SHA256Managed()
+                Dim sha As New SHA256Managed()
                 Using fs As FileStream = New FileStream(Arquivo, FileMode.Open, FileAccess.Read, FileShare.Read, 8192)
-                    md5.ComputeHash(fs)
+                    sha.ComputeHash(fs)
                 End Using
 
-                Dim hash As Byte() = md5.Hash
+                Dim hash As Byte() = sha.Hash
                 Dim s As New StringBuilder()
                 Dim b As Byte
 
@@ -82,12 +82,12 @@ Namespace Hash
 
             ElseIf Nivel = Tipo.Criptografia384 Then
 
-                Dim md5 As New SHA384Managed()
+                Dim sha As New SHA384Managed()
                 Using fs As FileStream = New FileStream(Arquivo, FileMode.Open, FileAccess.Read, FileShare.Read, 8192)
-                    md5.ComputeHash(fs)
+                    sha.ComputeHash(fs)
                 End Using
 
-                Dim hash As Byte() = md5.Hash
+                Dim hash As Byte() = sha.Hash
                 Dim s As New StringBuilder()
                 Dim b As Byte
 
@@ -99,12 +99,12 @@ Namespace Hash
 
             ElseIf Nivel = Tipo.Criptografia512 Then
 
-                Dim md5 As New SHA512Managed()
+                Dim sha As New SHA512Managed()
                 Using fs As FileStream = New FileStream(Arquivo, FileMode.Open, FileAccess.Read, FileShare.Read, 8192)
-                    md5.ComputeHash(fs)
+                    sha.ComputeHash(fs)
                 End Using
 
-                Dim hash As Byte() = md5.Hash
+                Dim hash As Byte() = sha.Hash
                 Dim s As New StringBuilder()
                 Dim b As Byte
 

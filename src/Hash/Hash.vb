@@ -15,9 +15,9 @@ Namespace Hash
         Public Function Checksum(Arquivo As String) As String
 
             ' Declara as variáveis
-            Dim nivel As New MD5CryptoServiceProvider
+            Dim provedor As New MD5CryptoServiceProvider
             Dim byteChecksum() As Byte
-            Dim nivelByteChecksum As Byte
+            Dim byteAtual As Byte
 
             ' Validação: Garante que o arquivo exista
             Using fs As New FileStream(Arquivo, _
@@ -27,18 +27,18 @@ Namespace Hash
                                  8192)
 
                 ' Cria o checksum para o arquivo
-                nivel.ComputeHash(fs)
+                provedor.ComputeHash(fs)
 
             ' Fecha o arquivo
             End Using
 
             ' Recebe o valor calculado em um array de bytes
-            byteChecksum = nivel.Hash
+            byteChecksum = provedor.Hash
 
             ' Exibe o hash em modo hexadecimal
             Dim sOutput As New StringBuilder()
-            For Each nivelByteChecksum In byteChecksum
-                sOutput.Append(String.Format("{0:X2}", nivelByteChecksum))
+            For Each byteAtual In byteChecksum
+                sOutput.Append(String.Format("{0:X2}", byteAtual))
             Next
 
             ' Retorna o string aplicando o checksum para o arquivo
@@ -55,11 +55,11 @@ Namespace Hash
 
             ' Declara as variáveis
             Dim byteHash() As Byte
-            Dim byteByte() As Byte = System.Text.Encoding.UTF8.GetBytes(Texto)
+            Dim byteTexto() As Byte = System.Text.Encoding.UTF8.GetBytes(Texto)
             Dim provedor As New MD5CryptoServiceProvider
 
             ' Aplica o hash
-            byteHash = provedor.ComputeHash(byteByte)
+            byteHash = provedor.ComputeHash(byteTexto)
 
             ' Eventual exibição hexadecimal
             If Not Hexa Then
@@ -90,9 +90,9 @@ Namespace Hash
         Public Function Checksum(Arquivo As String) As String
 
             ' Declara as variáveis
-            Dim nivel As New RIPEMD160Managed
+            Dim provedor As New RIPEMD160Managed
             Dim byteChecksum() As Byte
-            Dim nivelByteChecksum As Byte
+            Dim byteAtual As Byte
 
             ' Validação: Garante que o arquivo exista
             Using fs As New FileStream(Arquivo, _
@@ -102,18 +102,18 @@ Namespace Hash
                                  8192)
 
                 ' Cria o checksum para o arquivo
-                nivel.ComputeHash(fs)
+                provedor.ComputeHash(fs)
 
             ' Fecha o arquivo
             End Using
 
             ' Recebe o valor calculado em um array de bytes
-            byteChecksum = nivel.Hash
+            byteChecksum = provedor.Hash
 
             ' Exibe o hash em modo hexadecimal
             Dim sOutput As New StringBuilder()
-            For Each nivelByteChecksum In byteChecksum
-                sOutput.Append(String.Format("{0:X2}", nivelByteChecksum))
+            For Each byteAtual In byteChecksum
+                sOutput.Append(String.Format("{0:X2}", byteAtual))
             Next
 
             ' Retorna o string aplicando o checksum para o arquivo
@@ -130,11 +130,11 @@ Namespace Hash
 
             ' Declara as variáveis
             Dim byteHash() As Byte
-            Dim byteByte() As Byte = System.Text.Encoding.UTF8.GetBytes(Texto)
+            Dim byteTexto() As Byte = System.Text.Encoding.UTF8.GetBytes(Texto)
             Dim provedor As New RIPEMD160Managed
 
             ' Aplica o hash
-            byteHash = provedor.ComputeHash(byteByte)
+            byteHash = provedor.ComputeHash(byteTexto)
 
             ' Eventual exibição hexadecimal
             If Not Hexa Then
@@ -166,8 +166,8 @@ Namespace Hash
 
             ' Declara as variáveis
             Dim byteChecksum() As Byte
-            Dim nivelByteChecksum As Byte
-            Dim nivel As New System.Security.Cryptography.HMACMD5
+            Dim byteAtual As Byte
+            Dim hmac As New System.Security.Cryptography.HMACMD5
 
             ' Validação: Garante que o arquivo exista
             Using fs As New FileStream(Arquivo, _
@@ -177,18 +177,18 @@ Namespace Hash
                                  8192)
 
                 ' Cria o checksum para o arquivo
-                nivel.ComputeHash(fs)
+                hmac.ComputeHash(fs)
 
             ' Fecha o arquivo
             End Using
 
             ' Recebe o valor calculado em um array de bytes
-            byteChecksum = nivel.Hash
+            byteChecksum = hmac.Hash
 
             ' Exibe o hash em modo hexadecimal
             Dim sOutput As New StringBuilder()
-            For Each nivelByteChecksum In byteChecksum
-                sOutput.Append(String.Format("{0:X2}", nivelByteChecksum))
+            For Each byteAtual In byteChecksum
+                sOutput.Append(String.Format("{0:X2}", byteAtual))
             Next
 
             ' Retorna o string aplicando o checksum para o arquivo
@@ -206,11 +206,11 @@ Namespace Hash
 
             ' Declara as variáveis
             Dim byteHash() As Byte
-            Dim byteByte() As Byte = System.Text.Encoding.UTF8.GetBytes(Texto)
+            Dim byteTexto() As Byte = System.Text.Encoding.UTF8.GetBytes(Texto)
             Dim hmac As New System.Security.Cryptography.HMACMD5(System.Text.Encoding.UTF8.GetBytes(Chave))
 
             ' Aplica o hash
-            byteHash = hmac.ComputeHash(byteByte)
+            byteHash = hmac.ComputeHash(byteTexto)
 
             ' Eventual exibição hexadecimal
             If Not Hexa Then
@@ -242,8 +242,8 @@ Namespace Hash
 
             ' Declara as variáveis
             Dim byteChecksum() As Byte
-            Dim nivelByteChecksum As Byte
-            Dim nivel As New System.Security.Cryptography.HMACRIPEMD160
+            Dim byteAtual As Byte
+            Dim hmac As New System.Security.Cryptography.HMACRIPEMD160
 
             ' Validação: Garante que o arquivo exista
             Using fs As New FileStream(Arquivo, _
@@ -253,18 +253,18 @@ Namespace Hash
                                  8192)
 
                 ' Cria o checksum para o arquivo
-                nivel.ComputeHash(fs)
+                hmac.ComputeHash(fs)
 
             ' Fecha o arquivo
             End Using
 
             ' Recebe o valor calculado em um array de bytes
-            byteChecksum = nivel.Hash
+            byteChecksum = hmac.Hash
 
             ' Exibe o hash em modo hexadecimal
             Dim sOutput As New StringBuilder()
-            For Each nivelByteChecksum In byteChecksum
-                sOutput.Append(String.Format("{0:X2}", nivelByteChecksum))
+            For Each byteAtual In byteChecksum
+                sOutput.Append(String.Format("{0:X2}", byteAtual))
             Next
 
             ' Retorna o string aplicando o checksum para o arquivo
@@ -282,11 +282,11 @@ Namespace Hash
 
             ' Declara as variáveis
             Dim byteHash() As Byte
-            Dim byteByte() As Byte = System.Text.Encoding.UTF8.GetBytes(Texto)
+            Dim byteTexto() As Byte = System.Text.Encoding.UTF8.GetBytes(Texto)
             Dim hmac As New System.Security.Cryptography.HMACRIPEMD160(System.Text.Encoding.UTF8.GetBytes(Chave))
 
             ' Aplica o hash
-            byteHash = hmac.ComputeHash(byteByte)
+            byteHash = hmac.ComputeHash(byteTexto)
 
             ' Eventual exibição hexadecimal
             If Not Hexa Then
@@ -334,28 +334,28 @@ Namespace Hash
 
                 ' Declara as variáveis
                 Dim byteChecksum() As Byte
-                Dim nivelByteChecksum As Byte
+                Dim byteAtual As Byte
                 Dim sOutput As StringBuilder
-                Dim cp1 As HMACSHA1
+                Dim hmac As HMACSHA1
 
-                cp1 = New HMACSHA1
+                hmac = New HMACSHA1
 
                 ' Validação: Garante que o arquivo exista
                 Using fs As New FileStream(Arquivo, FileMode.Open, FileAccess.Read, FileShare.Read, BUFFER_SIZE)
 
                     ' Cria o checksum para o arquivo
-                    cp1.ComputeHash(fs)
+                    hmac.ComputeHash(fs)
 
                 ' Fecha o arquivo
                 End Using
 
                 ' Recebe o valor calculado em um array de bytes
-                byteChecksum = cp1.Hash
+                byteChecksum = hmac.Hash
 
                 ' Exibe o hash em modo hexadecimal
                 sOutput = New StringBuilder()
-                For Each nivelByteChecksum In byteChecksum
-                    sOutput.Append(String.Format("{0:X2}", nivelByteChecksum))
+                For Each byteAtual In byteChecksum
+                    sOutput.Append(String.Format("{0:X2}", byteAtual))
                 Next
 
                 ' Retorna o string aplicando o checksum para o arquivo
@@ -365,28 +365,28 @@ Namespace Hash
 
                 ' Declara as variáveis
                 Dim byteChecksum() As Byte
-                Dim nivelByteChecksum As Byte
+                Dim byteAtual As Byte
                 Dim sOutput As StringBuilder
-                Dim cp2 As HMACSHA256
+                Dim hmac As HMACSHA256
 
-                cp2 = New HMACSHA256
+                hmac = New HMACSHA256
 
                 ' Validação: Garante que o arquivo exista
                 Using fs As New FileStream(Arquivo, FileMode.Open, FileAccess.Read, FileShare.Read, BUFFER_SIZE)
 
                     ' Cria o checksum para o arquivo
-                    cp2.ComputeHash(fs)
+                    hmac.ComputeHash(fs)
 
                 ' Fecha o arquivo
                 End Using
 
                 ' Recebe o valor calculado em um array de bytes
-                byteChecksum = cp2.Hash
+                byteChecksum = hmac.Hash
 
                 ' Exibe o hash em modo hexadecimal
                 sOutput = New StringBuilder()
-                For Each nivelByteChecksum In byteChecksum
-                    sOutput.Append(String.Format("{0:X2}", nivelByteChecksum))
+                For Each byteAtual In byteChecksum
+                    sOutput.Append(String.Format("{0:X2}", byteAtual))
                 Next
 
                 ' Retorna o string aplicando o checksum para o arquivo
@@ -396,28 +396,28 @@ Namespace Hash
 
                 ' Declara as variáveis
                 Dim byteChecksum() As Byte
-                Dim nivelByteChecksum As Byte
+                Dim byteAtual As Byte
                 Dim sOutput As StringBuilder
-                Dim cp3 As HMACSHA384
+                Dim hmac As HMACSHA384
 
-                cp3 = New HMACSHA384
+                hmac = New HMACSHA384
 
                 ' Validação: Garante que o arquivo exista
                 Using fs As New FileStream(Arquivo, FileMode.Open, FileAccess.Read, FileShare.Read, BUFFER_SIZE)
 
                     ' Cria o checksum para o arquivo
-                    cp3.ComputeHash(fs)
+                    hmac.ComputeHash(fs)
 
                 ' Fecha o arquivo
                 End Using
 
                 ' Recebe o valor calculado em um array de bytes
-                byteChecksum = cp3.Hash
+                byteChecksum = hmac.Hash
 
                 ' Exibe o hash em modo hexadecimal
                 sOutput = New StringBuilder()
-                For Each nivelByteChecksum In byteChecksum
-                    sOutput.Append(String.Format("{0:X2}", nivelByteChecksum))
+                For Each byteAtual In byteChecksum
+                    sOutput.Append(String.Format("{0:X2}", byteAtual))
                 Next
 
                 ' Retorna o string aplicando o checksum para o arquivo
@@ -427,28 +427,28 @@ Namespace Hash
 
                 ' Declara as variáveis
                 Dim byteChecksum() As Byte
-                Dim nivelByteChecksum As Byte
+                Dim byteAtual As Byte
                 Dim sOutput As StringBuilder
-                Dim cp4 As HMACSHA512
+                Dim hmac As HMACSHA512
 
-                cp4 = New HMACSHA512
+                hmac = New HMACSHA512
 
                 ' Validação: Garante que o arquivo exista
                 Using fs As New FileStream(Arquivo, FileMode.Open, FileAccess.Read, FileShare.Read, BUFFER_SIZE)
 
                     ' Cria o checksum para o arquivo
-                    cp4.ComputeHash(fs)
+                    hmac.ComputeHash(fs)
 
                 ' Fecha o arquivo
                 End Using
 
                 ' Recebe o valor calculado em um array de bytes
-                byteChecksum = cp4.Hash
+                byteChecksum = hmac.Hash
 
                 ' Exibe o hash em modo hexadecimal
                 sOutput = New StringBuilder()
-                For Each nivelByteChecksum In byteChecksum
-                    sOutput.Append(String.Format("{0:X2}", nivelByteChecksum))
+                For Each byteAtual In byteChecksum
+                    sOutput.Append(String.Format("{0:X2}", byteAtual))
                 Next
 
                 ' Retorna o string aplicando o checksum para o arquivo
@@ -468,7 +468,7 @@ Namespace Hash
         Public Function GeraString(Texto As String, Nivel As Tipo, Chave As String, Optional Hexa As Boolean = True) As String
 
             ' Declara as variáveis
-            Dim byteByte() As Byte
+            Dim byteTexto() As Byte
             Dim byteHash() As Byte
 
             'The HMACSHA1 algorithm accepts arbitrary-length keys, and the 
@@ -487,9 +487,9 @@ Namespace Hash
             ' Verifica se o hash é o nivel Normal
             If Nivel = Tipo.Normal Then
 
-                byteByte = System.Text.Encoding.UTF8.GetBytes(Texto)
-                Dim hmac1 As New HMACSHA1(System.Text.Encoding.UTF8.GetBytes(Chave))
-                byteHash = hmac1.ComputeHash(byteByte)
+                byteTexto = System.Text.Encoding.UTF8.GetBytes(Texto)
+                Dim hmac As New HMACSHA1(System.Text.Encoding.UTF8.GetBytes(Chave))
+                byteHash = hmac.ComputeHash(byteTexto)
 
                 ' Eventual exibição hexadecimal
                 If Not Hexa Then
@@ -505,9 +505,9 @@ Namespace Hash
 
             ElseIf Nivel = Tipo.Criptografia256 Then
 
-                byteByte = System.Text.Encoding.UTF8.GetBytes(Texto)
-                Dim hmac2 As New HMACSHA256(System.Text.Encoding.UTF8.GetBytes(Chave))
-                byteHash = hmac2.ComputeHash(byteByte)
+                byteTexto = System.Text.Encoding.UTF8.GetBytes(Texto)
+                Dim hmac As New HMACSHA256(System.Text.Encoding.UTF8.GetBytes(Chave))
+                byteHash = hmac.ComputeHash(byteTexto)
 
                 ' Eventual exibição hexadecimal
                 If Not Hexa Then
@@ -523,9 +523,9 @@ Namespace Hash
 
             ElseIf Nivel = Tipo.Criptografia384 Then
 
-                byteByte = System.Text.Encoding.UTF8.GetBytes(Texto)
-                Dim hmac3 As New HMACSHA384(System.Text.Encoding.UTF8.GetBytes(Chave))
-                byteHash = hmac3.ComputeHash(byteByte)
+                byteTexto = System.Text.Encoding.UTF8.GetBytes(Texto)
+                Dim hmac As New HMACSHA384(System.Text.Encoding.UTF8.GetBytes(Chave))
+                byteHash = hmac.ComputeHash(byteTexto)
 
                 ' Eventual exibição hexadecimal
                 If Not Hexa Then
@@ -541,9 +541,9 @@ Namespace Hash
 
             ElseIf Nivel = Tipo.Criptografia512 Then
 
-                byteByte = System.Text.Encoding.UTF8.GetBytes(Texto)
-                Dim hmac4 As New HMACSHA512(System.Text.Encoding.UTF8.GetBytes(Chave))
-                byteHash = hmac4.ComputeHash(byteByte)
+                byteTexto = System.Text.Encoding.UTF8.GetBytes(Texto)
+                Dim hmac As New HMACSHA512(System.Text.Encoding.UTF8.GetBytes(Chave))
+                byteHash = hmac.ComputeHash(byteTexto)
 
                 ' Eventual exibição hexadecimal
                 If Not Hexa Then
